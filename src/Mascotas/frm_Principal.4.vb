@@ -40,6 +40,11 @@ Partial Public Class frm_Principal
         _canModify = _colorizer.ObtenerRestriccionModificar(Me.Name)
     End Sub
 
+    ' A host may hand in a closed connection; it is opened here.
+    Private Sub comprobarBaseDatos()
+        If _dbConnection.State <> ConnectionState.Open Then _dbConnection.Open()
+    End Sub
+
     Private Sub ApplyLanguage()
         ' Any language code other than "Español" triggers translation, while for Spanish the form
         ' is left as it is.

@@ -112,6 +112,7 @@ Partial Class frm_Principal
     ''' call ApplyLanguage.
     ''' </summary>
     Public Sub New(ByVal conexion As System.Data.OleDb.OleDbConnection, ByVal disco As String, ByVal proc As String, ByVal tamaño As Utilidades.Redimensionar, ByVal idiomaTrad As String, ByVal codCliente As Long, ByVal codMascota As Long)
+        InitializeComponent()
         _clientCode = codCliente
         _currentPetId = codMascota
         _dbConnection = conexion
@@ -132,6 +133,7 @@ Partial Class frm_Principal
     ''' own Redimensionar before launching.
     ''' </summary>
     Public Sub New()
+        InitializeComponent()
         ObtenerDisco_Procesador(_dbServer, _dbPath)
         _clientCode = 1L
         _currentPetId = -1L
