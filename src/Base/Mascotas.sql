@@ -46,7 +46,7 @@ CREATE TABLE Formularios (
     ColorFondo TEXT,
     Modificar INTEGER
 );
-INSERT INTO Formularios VALUES ('App.Mascotas.frm_Principal', 'frm_Principal', '#FFFFFF', '#FFFFC0', '#D0E8FF', '#E8F0F8', 1);
+INSERT INTO Formularios VALUES ('App.Mascotas.frm_Principal', 'frm_Principal', '#F8FFF0', '#FFFFC0', '#D0E8FF', '#E8F0F8', 1);
 
 -- Size of the program's windows.
 CREATE TABLE Dimensiones (Ancho REAL, Alto REAL);
