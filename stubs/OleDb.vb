@@ -48,14 +48,19 @@ Namespace System.Data.OleDb
     End Class
 
     Public Class OleDbDataAdapter
-        Private ReadOnly _adaptador As SqliteDataAdapter
+        Public ReadOnly SelectCommand As OleDbCommand
 
         Public Sub New(ByVal selectCommandText As String, ByVal selectConnection As OleDbConnection)
-            _adaptador = New SqliteDataAdapter(selectCommandText, selectConnection.Sqlite)
+            SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
         End Sub
 
         Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
-            Return _adaptador.Fill(dataSet, srcTable)
+            Using adaptador As New SqliteDataAdapter(SelectCommand.CommandText, SelectCommand.Connection.Sqlite)
+                For Each valor As Object In SelectCommand.Parameters.Valores
+                    adaptador.SelectCommand.Parameters.Add(New SqliteParameter With {.Value = valor})
+                Next
+                Return adaptador.Fill(dataSet, srcTable)
+            End Using
         End Function
     End Class
 
@@ -68,22 +73,22 @@ Namespace System.Data.OleDb
     End Class
 
     Public Class OleDbCommand
-        Private ReadOnly _texto As String
-        Private ReadOnly _conexion As OleDbConnection
+        Friend ReadOnly CommandText As String
+        Friend ReadOnly Connection As OleDbConnection
         Public ReadOnly Parameters As New OleDbParameterCollection
 
         Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
-            _texto = cmdText
-            _conexion = connection
+            CommandText = cmdText
+            Me.Connection = connection
         End Sub
 
         Public Function ExecuteNonQuery() As Integer
-            Dim texto As String = _texto
+            Dim texto As String = CommandText
             Dim valores As New List(Of Object)(Parameters.Valores)
-            Dim partes() As String = _texto.Trim().Split(New Char() {" "c}, 2)
+            Dim partes() As String = CommandText.Trim().Split(New Char() {" "c}, 2)
             Dim sentencia As Object = Nothing
             If partes.Length = 2 AndAlso Array.IndexOf(New String() {"SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER"}, partes(0).ToUpperInvariant()) < 0 Then
-                Using busqueda As New SqliteCommand("SELECT Sentencia FROM ConsultasGuardadas WHERE Nombre = ?", _conexion.Sqlite)
+                Using busqueda As New SqliteCommand("SELECT Sentencia FROM ConsultasGuardadas WHERE Nombre = ?", Connection.Sqlite)
                     busqueda.Parameters.Add(New SqliteParameter With {.Value = partes(0)})
                     sentencia = busqueda.ExecuteScalar()
                 End Using
@@ -95,7 +100,7 @@ Namespace System.Data.OleDb
                     valores.Add(valor.Trim())
                 Next
             End If
-            Using comando As New SqliteCommand(texto, _conexion.Sqlite)
+            Using comando As New SqliteCommand(texto, Connection.Sqlite)
                 For Each valor As Object In valores
                     comando.Parameters.Add(New SqliteParameter With {.Value = valor})
                 Next

@@ -44,7 +44,7 @@ Module DatabaseUtils
     End Sub
     Public Function LookupLongValue(ByVal database As Utilidades.ConexionBD, ByVal code As String, ByVal number As Long) As Long
         Dim reader As System.Data.DataTableReader
-        reader = database.ConsultaBD_DataTableReader(GetStringAt(5310) + code + GetStringAt(5407) & number)
+        reader = database.ConsultaBD_DataTableReader(GetStringAt(5310).TrimEnd("'"c) + "?" + GetStringAt(5407).TrimStart("'"c) & number, code)
         Dim result As Long = -1
         If reader.Read Then
             result = reader(GetStringAt(2341))
@@ -109,7 +109,7 @@ Module DatabaseUtils
                 Else
                     AddGroupRows(groupText, lastKey, groupId, grid, groupPrefix)
                     groupId = results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(268))
-                    lastKey = results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(7030))
+                    lastKey = IIf(IsDBNull(results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(7030))), "", results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(7030)))
                     lastSecondary = IIf(IsDBNull(results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(668))), "", results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(668)))
                     groupPrefix = IIf(IsDBNull(results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(668))), GetStringAt(7082), results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(668))) & GetStringAt(7099) & Mid(IIf(IsDBNull(results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(681))), GetStringAt(7102), results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(681))), 1, 1)
                     groupText = results.Tables(GetStringAt(7003)).Rows(rowIndex)(GetStringAt(7059))
@@ -135,7 +135,7 @@ Module DatabaseUtils
 
             chunkLength = 75
             position = 1
-            Do While position < Len(fullText)
+            Do While position <= Len(fullText)
                 chunkLength = 75
                 chunk = Mid(fullText, position, chunkLength)
                 If InStr(chunk, GetStringAt(7125)) Then

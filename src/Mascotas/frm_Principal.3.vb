@@ -55,27 +55,27 @@ Partial Public Class frm_Principal
             On Error GoTo 0
 
             msgerror = msgerror & "Codcliente" & Simbolos.IgualComilla & _clientCode & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.CentroCodigo & Simbolos.IgualComilla & txtcodigo.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Nombre & Simbolos.IgualComilla & txtnombre.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Identificacion & Simbolos.IgualComilla & txtIdentificacion.Text & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.CentroCodigo & Simbolos.IgualComilla & Replace(txtcodigo.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Nombre & Simbolos.IgualComilla & Replace(txtnombre.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Identificacion & Simbolos.IgualComilla & Replace(txtIdentificacion.Text, "'", "''") & Simbolos.ComillaComa
             msgerror = msgerror & Constantes.Columnas.FechaNacimiento & Simbolos.IgualComilla & dpNacimiento.Value.ToShortDateString & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Especie & Simbolos.IgualComilla & cbEspecie.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Peso & Simbolos.IgualComilla & txtPeso.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Alzada & Simbolos.IgualComilla & txtAlzada.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Raza & Simbolos.IgualComilla & cbRaza.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Color & Simbolos.IgualComilla & txtColor.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Sexo & Simbolos.IgualComilla & cbSexo.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.TipoPel & Simbolos.IgualComilla & txtTipoPelo.Text & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Especie & Simbolos.IgualComilla & Replace(cbEspecie.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Peso & Simbolos.IgualComilla & Replace(txtPeso.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Alzada & Simbolos.IgualComilla & Replace(txtAlzada.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Raza & Simbolos.IgualComilla & Replace(cbRaza.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Color & Simbolos.IgualComilla & Replace(txtColor.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Sexo & Simbolos.IgualComilla & Replace(cbSexo.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.TipoPel & Simbolos.IgualComilla & Replace(txtTipoPelo.Text, "'", "''") & Simbolos.ComillaComa
             msgerror = msgerror & Constantes.Columnas.FechaAlta & Simbolos.IgualComilla & dpFechaAlta.Value & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Alergias & Simbolos.IgualComilla & txtAlergias.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Enfermedades & Simbolos.IgualComilla & txtEnfermedades.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Notas & Simbolos.IgualComilla & txtNotas.Text & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "1" & Simbolos.IgualComilla & Nombre1 & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "2" & Simbolos.IgualComilla & Nombre2 & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "3" & Simbolos.IgualComilla & Nombre3 & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "4" & Simbolos.IgualComilla & Nombre4 & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "5" & Simbolos.IgualComilla & Nombre5 & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "6" & Simbolos.IgualComilla & Nombre6 & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Alergias & Simbolos.IgualComilla & Replace(txtAlergias.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Enfermedades & Simbolos.IgualComilla & Replace(txtEnfermedades.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Notas & Simbolos.IgualComilla & Replace(txtNotas.Text, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Foto & "1" & Simbolos.IgualComilla & Replace(Nombre1, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Foto & "2" & Simbolos.IgualComilla & Replace(Nombre2, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Foto & "3" & Simbolos.IgualComilla & Replace(Nombre3, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Foto & "4" & Simbolos.IgualComilla & Replace(Nombre4, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Foto & "5" & Simbolos.IgualComilla & Replace(Nombre5, "'", "''") & Simbolos.ComillaComa
+            msgerror = msgerror & Constantes.Columnas.Foto & "6" & Simbolos.IgualComilla & Replace(Nombre6, "'", "''") & Simbolos.ComillaComa
             Select Case _editMode
                 Case Constantes.Accion.Insert
                     msgerror = msgerror & StringResources.GetStringAt(2135) & _currentPetId & Simbolos.ComillaComa
@@ -116,7 +116,7 @@ Partial Public Class frm_Principal
 
         Dim dt As DataTableReader = _database.ConsultaBD_DataTableReader(SQL)
         While dt.Read
-            objpanel_Mascota = CrearObjetoPanel(dt.Item(Constantes.Columnas.ID), dt.Item(Constantes.Columnas.Nombre), dt.Item(Columnas.Foto & "1"), Color.White, Color.Black, Color.White, Color.Black, dt.Item(Constantes.Columnas.Nombre), True)
+            objpanel_Mascota = CrearObjetoPanel(dt.Item(Constantes.Columnas.ID), dt.Item(Constantes.Columnas.Nombre), IIf(IsDBNull(dt.Item(Columnas.Foto & "1")), "", dt.Item(Columnas.Foto & "1")), Color.White, Color.Black, Color.White, Color.Black, dt.Item(Constantes.Columnas.Nombre), True)
             objpanel_Mascota.VisibleLabel = True
             objpanel_Mascota.FuenteLabel = New Font("Arial", 9)
 
@@ -248,7 +248,9 @@ Partial Public Class frm_Principal
         If imagen.Length > 0 Then
             If System.IO.File.Exists(Application.StartupPath & Simbolos.Barra & imagen) Then
                 Dim RutaImagen As String = Application.StartupPath & Simbolos.Barra & imagen
-                objeto.ImagenPictureBox = Image.FromFile(RutaImagen)
+                Using archivo As Image = Image.FromFile(RutaImagen)
+                    objeto.ImagenPictureBox = New Bitmap(archivo)
+                End Using
                 objeto.MostrarImagen = True
             End If
         End If

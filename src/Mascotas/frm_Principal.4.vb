@@ -27,8 +27,6 @@ Partial Public Class frm_Principal
 
         'Colorear
         _colorizer = New Colorear(_dbConnection, _dbServer, _dbPath, System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & "." & Me.GetType.ToString) 'Carga los colores y añade las propiedades al formulario como ultima propiedad
-        ' The flag is set before colouring, so it is already True while ColorearFormulario runs.
-        _isLoaded = True
         _colorizer.ColorearFormulario(Me)
         'Redimensionar
         _resizer.ObtenerDimensiones(_formWidth, _formHeight) 'Obtiene el tamaño del formulario desde la base de datos
@@ -38,6 +36,7 @@ Partial Public Class frm_Principal
         _formWidth = Me.Width
         _formHeight = Me.Height
         _canModify = _colorizer.ObtenerRestriccionModificar(Me.Name)
+        _isLoaded = True
     End Sub
 
     ' A host may hand in a closed connection; it is opened here.
@@ -63,20 +62,21 @@ Partial Public Class frm_Principal
         Dim conn_manejador As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Application.StartupPath & "\Base\Bar_Basee.accdb"
         Dim conn_pro As New OleDb.OleDbConnection(conn_manejador)
         conn_pro.Open()
-
-        Dim ConProcesos As New ConexionBD(conn_pro)
-        Dim dt As DataTableReader
-        dt = ConProcesos.ConsultaBD_DataTableReader(Global.Data.StringResources.GetStringAt(2820))
-
-
-        ' Only the first row is used, and with no rows both outputs stay empty strings.
-        If dt.Read Then
-            disco = dt.Item("disco")
-            procesador = dt.Item("procesador")
-        End If
+        Try
+            Dim ConProcesos As New ConexionBD(conn_pro)
+            Dim dt As DataTableReader
+            dt = ConProcesos.ConsultaBD_DataTableReader(Global.Data.StringResources.GetStringAt(2820))
 
 
-        conn_pro.Close()
+            ' Only the first row is used, and with no rows both outputs stay empty strings.
+            If dt.Read Then
+                disco = dt.Item("disco")
+                procesador = dt.Item("procesador")
+            End If
+            dt.Close()
+        Finally
+            conn_pro.Close()
+        End Try
     End Sub
 
     Public Function obtenerNombreBD() As String

@@ -279,12 +279,12 @@ Partial Class frm_Principal
     End Sub
 
     ''' <summary>
-    ''' EnableFormFields runs whatever the limit check returns; a new record is prepared only when
-    ''' ComprobarLimiteItems returns False.
+    ''' The fields are enabled and a new record is prepared only when ComprobarLimiteItems returns
+    ''' False.
     ''' </summary>
     Private Sub AddPetRecord(ByVal sender As Object, ByVal e As EventArgs)
-        EnableFormFields()
         If Not _appUtilities.ComprobarLimiteItems(Data.StringResources.GetStringAt(818)) Then
+            EnableFormFields()
             _canModify = True
             lblMensajeEliminar.Visible = False
             ClearFields()

@@ -1,6 +1,6 @@
 ' Holds the program's OleDb connection and runs its queries and writes. Insert_BD_Local and
-' Update_BD_Local take the "col='val', " lists that the forms build and send the values as
-' parameters.
+' Update_BD_Local take the "col='val', " lists that the forms build, in which a quote inside a
+' value is doubled, and send the values as parameters. A query may take values for its ? marks.
 Namespace Utilidades
     Public Class ConexionBD
         Public _conexion As OleDbConnection
@@ -15,9 +15,12 @@ Namespace Utilidades
             Return New ConexionBD(conexion)
         End Function
 
-        Public Function ConsultaBD_DataTableReader(ByVal sql As String) As DataTableReader
+        Public Function ConsultaBD_DataTableReader(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTableReader
             Dim datos As New DataSet
             Dim adaptador As New OleDbDataAdapter(sql, _conexion)
+            For Each valor As Object In valores
+                adaptador.SelectCommand.Parameters.AddWithValue("?", valor)
+            Next
             adaptador.Fill(datos, "Consulta")
             Return datos.Tables("Consulta").CreateDataReader()
         End Function
@@ -59,10 +62,12 @@ Namespace Utilidades
             Dim inicio As Integer = 0
             Do While datos.IndexOf("='", inicio) >= 0
                 Dim igual As Integer = datos.IndexOf("='", inicio)
-                Dim fin As Integer = datos.IndexOf("', ", igual + 2)
-                If fin < 0 Then fin = datos.Length
+                Dim fin As Integer = igual + 2
+                Do While fin < datos.Length AndAlso (datos(fin) <> "'"c OrElse (fin + 1 < datos.Length AndAlso datos(fin + 1) = "'"c))
+                    fin += If(datos(fin) = "'"c, 2, 1)
+                Loop
                 columnas.Add(datos.Substring(inicio, igual - inicio).Trim())
-                valores.Add(datos.Substring(igual + 2, fin - igual - 2))
+                valores.Add(datos.Substring(igual + 2, fin - igual - 2).Replace("''", "'"))
                 inicio = Math.Min(fin + 3, datos.Length)
             Loop
         End Sub
