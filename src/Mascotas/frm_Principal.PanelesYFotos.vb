@@ -9,7 +9,7 @@ Partial Public Class frm_Principal
     Private Function SaveMascota() As Boolean
         SaveMascota = False
 
-        Dim msgerror As String = ""
+        Dim datos As String = ""
         If ValidateFields() = True Then
             On Error Resume Next
             Dim Foto1 As String = picFoto_1.Tag
@@ -54,35 +54,35 @@ Partial Public Class frm_Principal
 
             On Error GoTo 0
 
-            msgerror = msgerror & "Codcliente" & Simbolos.IgualComilla & _clientCode & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.CentroCodigo & Simbolos.IgualComilla & Replace(txtcodigo.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Nombre & Simbolos.IgualComilla & Replace(txtnombre.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Identificacion & Simbolos.IgualComilla & Replace(txtIdentificacion.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.FechaNacimiento & Simbolos.IgualComilla & dpNacimiento.Value.ToShortDateString & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Especie & Simbolos.IgualComilla & Replace(cbEspecie.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Peso & Simbolos.IgualComilla & Replace(txtPeso.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Alzada & Simbolos.IgualComilla & Replace(txtAlzada.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Raza & Simbolos.IgualComilla & Replace(cbRaza.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Color & Simbolos.IgualComilla & Replace(txtColor.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Sexo & Simbolos.IgualComilla & Replace(cbSexo.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.TipoPel & Simbolos.IgualComilla & Replace(txtTipoPelo.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.FechaAlta & Simbolos.IgualComilla & dpFechaAlta.Value & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Alergias & Simbolos.IgualComilla & Replace(txtAlergias.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Enfermedades & Simbolos.IgualComilla & Replace(txtEnfermedades.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Notas & Simbolos.IgualComilla & Replace(txtNotas.Text, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "1" & Simbolos.IgualComilla & Replace(Nombre1, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "2" & Simbolos.IgualComilla & Replace(Nombre2, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "3" & Simbolos.IgualComilla & Replace(Nombre3, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "4" & Simbolos.IgualComilla & Replace(Nombre4, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "5" & Simbolos.IgualComilla & Replace(Nombre5, "'", "''") & Simbolos.ComillaComa
-            msgerror = msgerror & Constantes.Columnas.Foto & "6" & Simbolos.IgualComilla & Replace(Nombre6, "'", "''") & Simbolos.ComillaComa
+            datos = datos & "Codcliente" & Simbolos.IgualComilla & _clientCode & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.CentroCodigo & Simbolos.IgualComilla & Replace(txtcodigo.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Nombre & Simbolos.IgualComilla & Replace(txtnombre.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Identificacion & Simbolos.IgualComilla & Replace(txtIdentificacion.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.FechaNacimiento & Simbolos.IgualComilla & dpNacimiento.Value.ToShortDateString & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Especie & Simbolos.IgualComilla & Replace(cbEspecie.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Peso & Simbolos.IgualComilla & Replace(txtPeso.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Alzada & Simbolos.IgualComilla & Replace(txtAlzada.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Raza & Simbolos.IgualComilla & Replace(cbRaza.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Color & Simbolos.IgualComilla & Replace(txtColor.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Sexo & Simbolos.IgualComilla & Replace(cbSexo.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.TipoPel & Simbolos.IgualComilla & Replace(txtTipoPelo.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.FechaAlta & Simbolos.IgualComilla & dpFechaAlta.Value & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Alergias & Simbolos.IgualComilla & Replace(txtAlergias.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Enfermedades & Simbolos.IgualComilla & Replace(txtEnfermedades.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Notas & Simbolos.IgualComilla & Replace(txtNotas.Text, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Foto & "1" & Simbolos.IgualComilla & Replace(Nombre1, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Foto & "2" & Simbolos.IgualComilla & Replace(Nombre2, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Foto & "3" & Simbolos.IgualComilla & Replace(Nombre3, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Foto & "4" & Simbolos.IgualComilla & Replace(Nombre4, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Foto & "5" & Simbolos.IgualComilla & Replace(Nombre5, "'", "''") & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Foto & "6" & Simbolos.IgualComilla & Replace(Nombre6, "'", "''") & Simbolos.ComillaComa
             Select Case _editMode
                 Case Constantes.Accion.Insert
-                    msgerror = msgerror & StringResources.GetStringAt(2135) & _currentPetId & Simbolos.ComillaComa
-                    _database.Insert_BD_Local(Tablas.Mascotas, msgerror, _migrationValue, _migrationFlag, "")
+                    datos = datos & StringResources.GetStringAt(2135) & _currentPetId & Simbolos.ComillaComa
+                    _database.Insert_BD_Local(Tablas.Mascotas, datos, _migrationValue, _migrationFlag, "")
                     SaveMascota = True
                 Case Constantes.Accion.Update
-                    _database.Update_BD_Local(Tablas.Mascotas, msgerror, _migrationValue, _migrationFlag, Constantes.Columnas.ID & Simbolos.IgualComilla & _currentPetId, False, "", "", "", -1)
+                    _database.Update_BD_Local(Tablas.Mascotas, datos, _migrationValue, _migrationFlag, Constantes.Columnas.ID & Simbolos.IgualComilla & _currentPetId, False, "", "", "", -1)
                     SaveMascota = True
             End Select
 
