@@ -54,7 +54,7 @@ Partial Public Class frm_Principal
 
             On Error GoTo 0
 
-            datos = datos & "Codcliente" & Simbolos.IgualComilla & _clientCode & Simbolos.ComillaComa
+            datos = datos & Constantes.Columnas.Codcliente & Simbolos.IgualComilla & _clientCode & Simbolos.ComillaComa
             datos = datos & Constantes.Columnas.CentroCodigo & Simbolos.IgualComilla & Replace(txtcodigo.Text, "'", "''") & Simbolos.ComillaComa
             datos = datos & Constantes.Columnas.Nombre & Simbolos.IgualComilla & Replace(txtnombre.Text, "'", "''") & Simbolos.ComillaComa
             datos = datos & Constantes.Columnas.Identificacion & Simbolos.IgualComilla & Replace(txtIdentificacion.Text, "'", "''") & Simbolos.ComillaComa
@@ -314,7 +314,7 @@ Partial Public Class frm_Principal
     Private Sub OnDeleteClick(sender As Object, e As EventArgs)
         _canModify = True
         lblMensajeEliminar.Visible = True
-        _editMode = "Eliminar"
+        _editMode = Acciones.ACCION_GUARDAR
 
         fm_boton.Top = 0
         fm_boton.Left = 0
