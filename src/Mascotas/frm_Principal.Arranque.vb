@@ -80,11 +80,9 @@ Partial Public Class frm_Principal
     End Sub
 
     Public Function obtenerNombreBD() As String
-        Dim nombreCompleto As String = ""
         ' Keeps the text before the first dot of the file name, so "Base\mascotas.accdb" gives
         ' "mascotas", which is returned as "MASCOTAS".
-        nombreCompleto = Split(System.IO.Path.GetFileName(_dbConnection.DataSource), ".")(0)
-        Return UCase(nombreCompleto)
+        Return UCase(Split(System.IO.Path.GetFileName(_dbConnection.DataSource), ".")(0))
     End Function
 
     'Descartar reemplazos de un formulario para limpiar la lista de componentes.

@@ -110,7 +110,6 @@ Partial Public Class frm_Principal
 
 #Region "Cargar listado de Mascotas"
     Private Sub LoadMascotaPanels(Optional ByVal CargarMascota As Boolean = False)
-        Dim cont As Integer = 0
         Dim lista As New List(Of Object)
         Dim SQL As String = SQLSimbolos.Seleccionar & SQLSimbolos.Todos & SQLSimbolos.De & Tablas.Mascotas & SQLSimbolos.Donde & Constantes.Columnas.Codcliente & SQLSimbolos.IgualComillas & _clientCode
 
@@ -180,7 +179,6 @@ Partial Public Class frm_Principal
 #End Region
 
     Private Sub LoadFotosMascota()
-        Dim cont As Integer = 0
         Dim lista As New List(Of Object)
         Dim listaFotos As New List(Of String)
         Dim FotoPrincipal As String = ""
@@ -232,9 +230,8 @@ Partial Public Class frm_Principal
     End Sub
 
     Private Sub OnMascotaPanelClick(sender As Object, e As ObjetoPanel)
-        Dim objeto As ObjetoPanel = e
-        If objeto.Valor IsNot Nothing Then
-            _currentPetId = CInt(objeto.Valor)
+        If e.Valor IsNot Nothing Then
+            _currentPetId = e.Valor
             _isLoaded = False
             ClearFields()
             _isLoaded = True
