@@ -151,7 +151,7 @@ Partial Class frm_Principal
     Public Sub CargarDatosIniciales()
         Dim reader As System.Data.DataTableReader = _database.ConsultaBD_DataTableReader(Data.StringResources.GetStringAt(140) + _diskProcessor + Data.StringResources.GetStringAt(265))
         ' Only the first row is used; with no rows the previous code (-1 by default) is kept.
-        If reader.Read() Then _latestRecordCode = CLng(reader(Data.StringResources.GetStringAt(268)))
+        If reader.Read() Then _latestRecordCode = reader(Data.StringResources.GetStringAt(268))
     End Sub
 
     ''' <summary>
@@ -178,11 +178,11 @@ Partial Class frm_Principal
                 ' as a string.
                 If reader(Data.StringResources.GetStringAt(378)) = Data.StringResources.GetStringAt(401) Then
                     _migrationFlag = True
-                    _migrationValue = CStr(reader(Data.StringResources.GetStringAt(404)))
+                    _migrationValue = reader(Data.StringResources.GetStringAt(404))
                 End If
                 If reader(Data.StringResources.GetStringAt(378)) = Data.StringResources.GetStringAt(429) Then
                     _migrationFlag = True
-                    _migrationValue = CStr(reader(Data.StringResources.GetStringAt(404)))
+                    _migrationValue = reader(Data.StringResources.GetStringAt(404))
                 End If
             End If
         End If
@@ -264,16 +264,16 @@ Partial Class frm_Principal
         If reader.Read() Then
             ' Each null column becomes an empty string; IIf evaluates both branches, so the column
             ' is read even when it is null.
-            txtCliente_Nombre.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(668))), "", reader(Data.StringResources.GetStringAt(668))))
-            txtCliente_Apellidos.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(681))), "", reader(Data.StringResources.GetStringAt(681))))
-            txtCliente_DNI.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(700))), "", reader(Data.StringResources.GetStringAt(700))))
-            txtCliente_Movil.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(707))), "", reader(Data.StringResources.GetStringAt(707))))
-            txtCliente_Fijo.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(726))), "", reader(Data.StringResources.GetStringAt(726))))
-            txtCliente_Email.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(745))), "", reader(Data.StringResources.GetStringAt(745))))
-            txtCliente_Direccion.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(756))), "", reader(Data.StringResources.GetStringAt(756))))
-            txtCliente_Poblacion.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(775))), "", reader(Data.StringResources.GetStringAt(775))))
-            txtCliente_Provincia.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(794))), "", reader(Data.StringResources.GetStringAt(794))))
-            txtCliente_CP.Text = CStr(IIf(IsDBNull(reader(Data.StringResources.GetStringAt(813))), "", reader(Data.StringResources.GetStringAt(813))))
+            txtCliente_Nombre.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(668))), "", reader(Data.StringResources.GetStringAt(668)))
+            txtCliente_Apellidos.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(681))), "", reader(Data.StringResources.GetStringAt(681)))
+            txtCliente_DNI.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(700))), "", reader(Data.StringResources.GetStringAt(700)))
+            txtCliente_Movil.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(707))), "", reader(Data.StringResources.GetStringAt(707)))
+            txtCliente_Fijo.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(726))), "", reader(Data.StringResources.GetStringAt(726)))
+            txtCliente_Email.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(745))), "", reader(Data.StringResources.GetStringAt(745)))
+            txtCliente_Direccion.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(756))), "", reader(Data.StringResources.GetStringAt(756)))
+            txtCliente_Poblacion.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(775))), "", reader(Data.StringResources.GetStringAt(775)))
+            txtCliente_Provincia.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(794))), "", reader(Data.StringResources.GetStringAt(794)))
+            txtCliente_CP.Text = IIf(IsDBNull(reader(Data.StringResources.GetStringAt(813))), "", reader(Data.StringResources.GetStringAt(813)))
         End If
         reader.Close()
     End Sub
