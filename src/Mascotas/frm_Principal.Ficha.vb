@@ -163,7 +163,6 @@ Partial Public Class frm_Principal
             ClearFields()
         End If
     End Sub
-    ' END: LoadPet
 
     Private Sub OnAcceptClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
@@ -210,7 +209,6 @@ Partial Public Class frm_Principal
         End Select
 
     End Sub
-    ' END: OnAcceptClick
 
     Private Sub SaveRecord()
         ' Guarda o actualiza los datos de la Mascota mediante una transacción
@@ -221,7 +219,6 @@ Partial Public Class frm_Principal
         _database.GrabacionBD(sql)
 
     End Sub
-    ' END: SaveRecord
 
     Private Function ValidateFields() As Boolean
         ' Checks run in order (code, name, species, breed), and the first empty one shows its
@@ -255,7 +252,6 @@ Partial Public Class frm_Principal
         ' Reached only when all four fields hold at least one character.
         Return (True)
     End Function
-    ' END: ValidateFields
 
 
 #End Region
