@@ -107,7 +107,7 @@ Partial Class frm_Principal
         AddHandler Me.btnSalir.Click, AddressOf Me.OnExitClick
         AddHandler Me.btnNuevo.Click, AddressOf Me.AddPetRecord
         AddHandler Me.btnAceptar.Click, AddressOf Me.OnAcceptClick
-        AddHandler Me.btnCancelar.Click, AddressOf Me.EnableEditing
+        AddHandler Me.btnCancelar.Click, AddressOf Me.OnCancelClick
         AddHandler Me.btnHistorial.Click, AddressOf Me.OnHistorialClick
         AddHandler Me.btnEliminar.Click, AddressOf Me.OnDeleteClick
         For Each campo As Control In New Control() {Me.txtcodigo, Me.txtnombre, Me.txtIdentificacion, Me.cbEspecie, Me.cbRaza, Me.txtPeso, Me.txtAlzada, Me.txtColor, Me.cbSexo, Me.txtTipoPelo, Me.txtUltimaVisita, Me.txtAtendidoPor}

@@ -40,7 +40,7 @@ Partial Class frm_Principal
     ''' </summary>
     Private _isLoaded As Boolean
     ''' <summary>
-    ''' Gates the change handlers together with _isLoaded; EnableEditing sets it from the
+    ''' Gates the change handlers together with _isLoaded; OnCancelClick sets it from the
     ''' colorizer's restriction for this form, and AddPetRecord sets it to True.
     ''' </summary>
     Private _canModify As Boolean
@@ -379,7 +379,7 @@ Partial Class frm_Principal
     ''' Hides the button panel and rebuilds the panels before reading the modify permission for this
     ''' form's name.
     ''' </summary>
-    Private Sub EnableEditing(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnCancelClick(ByVal sender As Object, ByVal e As EventArgs)
         fm_boton.Visible = False
         LoadMascotaPanels(True)
         _canModify = _colorizer.ObtenerRestriccionModificar(Me.Name)
