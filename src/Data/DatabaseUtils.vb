@@ -70,7 +70,6 @@ Module DatabaseUtils
         Dim lastSecondary As String = ""
         Dim groupId As String
         Dim groupText As String = ""
-        Dim spareText As String = ""
         Dim groupPrefix As String = ""
         groupId = ""
 
